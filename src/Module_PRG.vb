@@ -38,7 +38,8 @@ Module Module_PRG
         PRG_Title = PRG_Name & " " & PRG_Version
         PRG_Exe = my_ExePath
         PRG_Path = Path.GetDirectoryName(my_ExePath)
-        PRG_Log = Path.Combine(PRG_Path, PRG_Name & ".log")
+        PRG_Log = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), PRG_Name, PRG_Name & ".log")
+        Directory.CreateDirectory(Path.GetDirectoryName(PRG_Log))
         PRG_Server = Configuration.ConfigurationManager.AppSettings("UpdateServer")
     End Sub
 
@@ -147,7 +148,10 @@ Module Module_PRG
         If my_NotifyIcon Is Nothing Then
             my_MsgBox(my_Text, If(my_Warning, MessageBoxIcon.Warning, MessageBoxIcon.Information), False)
         Else
-            my_NotifyIcon.ShowBalloonTip(5000, PRG_Name, my_Text, If(my_Warning, ToolTipIcon.Warning, ToolTipIcon.Info))
+            my_NotifyIcon.BalloonTipTitle = PRG_Name
+            my_NotifyIcon.BalloonTipIcon = If(my_Warning, ToolTipIcon.Warning, ToolTipIcon.Info)
+            my_NotifyIcon.BalloonTipText = my_Text
+            my_NotifyIcon.ShowBalloonTip(5000)
         End If
     End Sub
 
