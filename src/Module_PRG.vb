@@ -53,7 +53,8 @@ Module Module_PRG
     End Sub
 
     ''' <summary>
-    ''' One store for all settings, kept for the user. The flags of the callers' form choose nothing.
+    ''' One store for all settings, kept for the user. The section and flags of the callers' form
+    ''' choose nothing.
     ''' </summary>
     Function Config_Read(ByVal my_Name As String, ByVal my_Default As String, ByVal my_Flag As Boolean) As String
         Return GetSetting(PRG_Name, "Settings", my_Name, my_Default)
