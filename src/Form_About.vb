@@ -5,7 +5,7 @@ Public Class Form_About
 
         Me.Text = "About " & PRG_Name
         Me.Label_Title.Text = PRG_Title
-        Me.Label_Version.Text = "Version " & my_Info.Version.ToString
+        Me.Label_Version.Text = "Version " & PRG_Version
         Me.Label_Copyright.Text = my_Info.Copyright
     End Sub
 

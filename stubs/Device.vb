@@ -12,20 +12,16 @@
 Namespace Global.System.IO
 
     Friend Class DriveInfo
-        Private ReadOnly my_Fields() As String
+        Friend ReadOnly my_Fields() As String
 
         Private Sub New(ByVal my_Line As String)
             my_Fields = my_Line.Split("|"c)
         End Sub
 
-        Friend Shared Function Table() As String()
-            Dim my_File = Environment.GetEnvironmentVariable("FDLED_DRIVES")
-            If String.IsNullOrEmpty(my_File) OrElse Not File.Exists(my_File) Then Return New String() {}
-            Return Array.FindAll(File.ReadAllLines(my_File), Function(l) l.Trim <> "")
-        End Function
-
         Public Shared Function GetDrives() As DriveInfo()
-            Return Array.ConvertAll(Table(), Function(l) New DriveInfo(l))
+            Dim my_File = Environment.GetEnvironmentVariable("FDLED_DRIVES")
+            If String.IsNullOrEmpty(my_File) OrElse Not File.Exists(my_File) Then Return New DriveInfo() {}
+            Return Array.ConvertAll(Array.FindAll(File.ReadAllLines(my_File), Function(l) l.Trim <> ""), Function(l) New DriveInfo(l))
         End Function
 
         Public ReadOnly Property Name As String
@@ -78,9 +74,9 @@ Namespace Global.System.Diagnostics
         Public ReadOnly Property RawValue As Long
             Get
                 Dim my_Column = If(CounterName = "Disk Write Bytes/sec", 6, 5)
-                For Each my_Line In IO.DriveInfo.Table()
-                    Dim my_Fields = my_Line.Split("|"c)
-                    If my_Fields(0).Trim.ToUpper.StartsWith(InstanceName.ToUpper) AndAlso my_Fields.Length > my_Column AndAlso my_Fields(my_Column).Trim <> "" Then
+                For Each my_Drive In IO.DriveInfo.GetDrives()
+                    Dim my_Fields = my_Drive.my_Fields
+                    If my_Drive.Name.ToUpper.StartsWith(InstanceName.ToUpper) AndAlso my_Fields.Length > my_Column AndAlso my_Fields(my_Column).Trim <> "" Then
                         Return Long.Parse(my_Fields(my_Column).Trim)
                     End If
                 Next
