@@ -499,6 +499,7 @@ Public Class Form_Main
                                 ' letter is missing, so only drives with a working counter count
                                 ' as ready.
                                 my_TestNR = pCounterR_Name.RawValue
+                                pCounterR_Name.Dispose()
 
                                 flagName = flagName & driveJ.Name
 
@@ -545,6 +546,14 @@ Public Class Form_Main
             End While
 
             'START RESCAN DRIVES
+            If PRV_PCounter IsNot Nothing Then
+                For Each pC In PRV_PCounter
+                    If Not pC.pCounterR Is Nothing Then
+                        pC.pCounterR.Dispose()
+                        pC.pCounterW.Dispose()
+                    End If
+                Next
+            End If
             ReDim PRV_PCounter(0)
 
             CountDisk = 0
@@ -565,6 +574,7 @@ Public Class Form_Main
                         ' Same probe as the name check: a drive whose counter cannot be read is
                         ' not listed or monitored, and its error goes into my_error.
                         my_TestNR = pCounterR_Name.RawValue
+                        pCounterR_Name.Dispose()
 
 
                         Dim M_FlashDrive As ToolStripMenuItem = _

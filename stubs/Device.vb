@@ -60,6 +60,8 @@ End Namespace
 Namespace Global.System.Diagnostics
 
     Friend Class PerformanceCounter
+        Inherits ComponentModel.Component
+
         Public Property CategoryName As String
         Public Property CounterName As String
         Public Property InstanceName As String
