@@ -11,7 +11,7 @@ Public Class Form_Main
     ''' <summary>
     ''' -1 never equals a drive count, so the first call to initDrives always rebuilds.
     ''' </summary>
-    Dim HDD_RescanLenght As Integer = -1
+    Dim HDD_RescanLength As Integer = -1
     Dim HDD_RescanErrors As Integer = 0
     Dim HDD_RescanForce As Boolean = False
     Dim HDD_LastRescan As Integer
@@ -24,14 +24,14 @@ Public Class Form_Main
     Dim PRV_Timer_CKUPD As Integer = 0
     Dim PRV_PCounter() As str_Counter
 
-    Private Sub Form_LED_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form_Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim my_FD_LED_Color_Read As String
         Dim my_FD_LED_Color_Write As String
 
         Dim i As Integer
-        Dim j As Boolean
-        Dim k As Boolean
+        Dim flagReadFound As Boolean
+        Dim flagWriteFound As Boolean
 
         Try
             PRG_Loading = True
@@ -54,38 +54,38 @@ Public Class Form_Main
                 End If
 
                 'CHECK IF COLOR EXIST
-                j = False
-                k = False
+                flagReadFound = False
+                flagWriteFound = False
                 ' Names are compared case-insensitively against the ImageList keys. A saved name
                 ' with no key falls back to Green or Red, which must exist as keys.
                 For i = 0 To ImageList_FDLED.Images.Count - 1
                     If ImageList_FDLED.Images.Keys(i).ToUpper = my_FD_LED_Color_Read.ToUpper Then
-                        j = True
+                        flagReadFound = True
                     End If
                     If ImageList_FDLED.Images.Keys(i).ToUpper = my_FD_LED_Color_Write.ToUpper Then
-                        k = True
+                        flagWriteFound = True
                     End If
                 Next i
 
-                If j = False Then
+                If flagReadFound = False Then
                     my_FD_LED_Color_Read = "Green"
                 End If
-                If k = False Then
+                If flagWriteFound = False Then
                     my_FD_LED_Color_Write = "Red"
                 End If
 
                 'SHOW SUBMENU FOR DEVICE-LEDS (READ)
-                Dim flagReady As Boolean
+                Dim flagRead As Boolean
                 Dim LEDbmp As Bitmap
                 Dim M_DevLED As ToolStripMenuItem
                 For i = 0 To ImageList_FDLED.Images.Count - 1
 
-                    flagReady = False
+                    flagRead = False
                     M_DevLED = New ToolStripMenuItem
 
                     If ImageList_FDLED.Images.Keys(i).ToUpper = my_FD_LED_Color_Read.ToUpper Then
                         LEDbmp = ImageList_FDLED.Images.Item(i)
-                        flagReady = True
+                        flagRead = True
 
                         ' The idle icon is always Systray_FDLED_IDLE's icon; only the read and
                         ' write icons follow the chosen colours.
@@ -97,7 +97,7 @@ Public Class Form_Main
                     M_DevLED.Tag = ImageList_FDLED.Images.Keys(i)
                     M_DevLED.Image = ImageList_FDLED.Images.Item(i)
                     M_DevLED.ImageAlign = ContentAlignment.MiddleLeft
-                    M_DevLED.Checked = flagReady
+                    M_DevLED.Checked = flagRead
                     Me.ToolStripMenuItem_FD_LED_Color_Read.DropDownItems.Add(M_DevLED)
                     AddHandler M_DevLED.Click, AddressOf ToolStripMenuItem_FD_LED_Color_Read_Click
                 Next
@@ -432,19 +432,19 @@ Public Class Form_Main
             HDD_RescanForce = False
         End If
 
-        Dim my_drivesRemovable() As DriveInfo = DriveInfo.GetDrives()
+        Dim my_drives() As DriveInfo = DriveInfo.GetDrives()
         Dim my_drive As DriveInfo
         Dim my_lastRescan As Integer
         Dim my_driveName As String
         Dim CountDisk As Integer
-        Dim flagAutorun As Boolean
+        Dim flagExit As Boolean
         Dim my_error As String
 
         'IN CASE A DEVICE IS CONNECTED, FORCE REINITIALIZATION
         Dim flagR_Name As String = ""
         Dim flagR_ReadyStatus As String = ""
         Try
-            For Each driveI As DriveInfo In my_drivesRemovable
+            For Each driveI As DriveInfo In my_drives
                 ' A: is left out of the signature and the name check only; the rebuild loop below
                 ' does not skip it.
                 If Strings.Left(driveI.Name, 2).ToUpper <> "A:" Then
@@ -468,7 +468,7 @@ Public Class Form_Main
         ' And binds tighter than Or, so this reads (same drive count And HDD_LastRescan <= 1) Or
         ' my_ForceScan. The name check runs on the first two scans after a rebuild, then only when
         ' forced.
-        If my_drivesRemovable.Length = HDD_RescanLenght And HDD_LastRescan <= 1 Or my_ForceScan Then
+        If my_drives.Length = HDD_RescanLength And HDD_LastRescan <= 1 Or my_ForceScan Then
             'DOUBLE SCAN IN CASE AN USB IS SCANNED AS CDROM FIRST
 
             'IF ANY DEVICE IS USER-READY -> RESCAN
@@ -476,7 +476,7 @@ Public Class Form_Main
             Dim flagName As String = ""
 
             'CHECK DRIVE NAMES FOR USER-READY DEVICES
-            For Each driveJ As DriveInfo In my_drivesRemovable
+            For Each driveJ As DriveInfo In my_drives
                 Try
 
 
@@ -528,10 +528,10 @@ Public Class Form_Main
             HDD_LastNames = flagName
         End If
 
-        If my_drivesRemovable.Length <> HDD_RescanLenght Or my_ForceScan Then
+        If my_drives.Length <> HDD_RescanLength Or my_ForceScan Then
             'DOUBLE SCAN IN CASE AN USB IS SCANNED AS CDROM FIRST
 
-            HDD_RescanLenght = my_drivesRemovable.Length
+            HDD_RescanLength = my_drives.Length
             HDD_LastRescan = 0
 
             'SAVE OLD DEVICES
@@ -558,7 +558,7 @@ Public Class Form_Main
 
             CountDisk = 0
             my_error = ""
-            For Each my_drive In my_drivesRemovable
+            For Each my_drive In my_drives
                 If my_drive.DriveType = DriveType.Removable And my_drive.IsReady Then
 
                     Try
@@ -657,7 +657,7 @@ Public Class Form_Main
             ' errors gets the placeholder item below.
             If CountDisk = 0 And my_error <> "" Then
                 'GENERATED ERROR IN PROCESSING DISKS
-                flagAutorun = True
+                flagExit = True
                 Update_LOG(my_error, False, "", False)
                 ' The error text is matched in upper case, so this depends on exception messages
                 ' in English.
@@ -679,7 +679,7 @@ Public Class Form_Main
                     'RESCAN IF BOOTING
                     If PRG_Loading Then
                         ' Counted only while PRG_Loading. The seventh failure shows the errors,
-                        ' leaves flagAutorun True, and the program closes.
+                        ' leaves flagExit True, and the program closes.
                         HDD_RescanErrors = HDD_RescanErrors + 1
                         If HDD_RescanErrors > 6 Then
                             MessageBox.Show("No drives found! Possible errors:" & vbNewLine & vbNewLine & _
@@ -697,15 +697,15 @@ Public Class Form_Main
                             ' Timer_Rescan tick rebuild even if nothing changed.
                             HDD_LastRescan = 0
                             HDD_RescanForce = True
-                            flagAutorun = False
+                            flagExit = False
                         End If
                     Else
                         HDD_LastRescan = 0
                         HDD_RescanForce = True
-                        flagAutorun = False
+                        flagExit = False
                     End If
                 End If
-                If flagAutorun Then
+                If flagExit Then
                     MessageBox.Show("The application will close. Please fix this error and execute again the software.", PRG_Name, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     PRG_Exit = True
                     Return False
@@ -718,11 +718,11 @@ Public Class Form_Main
             If CountDisk = 0 And my_error = "" Then
                 'NO DEVICE FOUND
 
-                Dim flushToolTip As New ToolStripMenuItem
-                flushToolTip.Text = "No flash drives detected"
-                flushToolTip.Tag = ""
-                flushToolTip.Enabled = False
-                ToolStripMenuItem_FlashDrives.DropDownItems.Add(flushToolTip)
+                Dim M_NoFlashDrive As New ToolStripMenuItem
+                M_NoFlashDrive.Text = "No flash drives detected"
+                M_NoFlashDrive.Tag = ""
+                M_NoFlashDrive.Enabled = False
+                ToolStripMenuItem_FlashDrives.DropDownItems.Add(M_NoFlashDrive)
             End If
         Else
             HDD_LastRescan = HDD_LastRescan + 1
@@ -764,7 +764,7 @@ Public Class Form_Main
     End Sub
     ''' <summary>
     ''' Unchecks every rate item so only the chosen one stays checked. The saved value must match a
-    ''' Case in Form_LED_Load to be restored.
+    ''' Case in Form_Main_Load to be restored.
     ''' </summary>
     Private Sub setLEDinterval(ByRef my_menuItem As ToolStripMenuItem, my_Interval As Integer)
 
