@@ -434,14 +434,11 @@ Public Class Form_Main
 
         Dim my_drives() As DriveInfo = DriveInfo.GetDrives()
         Dim my_drive As DriveInfo
-        Dim my_lastRescan As Integer
-        Dim my_driveName As String
         Dim CountDisk As Integer
         Dim flagExit As Boolean
         Dim my_error As String
 
         'IN CASE A DEVICE IS CONNECTED, FORCE REINITIALIZATION
-        Dim flagR_Name As String = ""
         Dim flagR_ReadyStatus As String = ""
         Try
             For Each driveI As DriveInfo In my_drives
@@ -598,7 +595,7 @@ Public Class Form_Main
                             ' Bytes to GB rounded to one decimal, e.g. 16,008,609,792 / 1024^3 =
                             ' 14.909 gives 14.9. ToString uses the current culture's decimal
                             ' separator.
-                            DriveCapacityValue = Math.Round((CDbl(my_drive.TotalSize) / 1024 / 1024 / 1024), 1)
+                            DriveCapacityValue = Math.Round((my_drive.TotalSize / 1024 / 1024 / 1024), 1)
                             DriveCapacity = " [" & DriveCapacityValue.ToString & " GB]"
                         Catch ex As Exception
                             DriveCapacity = ""
@@ -629,21 +626,20 @@ Public Class Form_Main
                         ' array by one.
                         ReDim Preserve PRV_PCounter(CountDisk)
 
-                        Dim j As Integer = CountDisk
                         Dim my_letter As String = Strings.Left(my_drive.Name, 2).ToUpper
 
-                        PRV_PCounter(j).pDisk = my_letter
-                        PRV_PCounter(j).pCounterR = New System.Diagnostics.PerformanceCounter
-                        PRV_PCounter(j).pCounterR.CategoryName = "LogicalDisk"
-                        PRV_PCounter(j).pCounterR.CounterName = "Disk Read Bytes/sec"
-                        PRV_PCounter(j).pCounterR.ReadOnly = True
-                        PRV_PCounter(j).pCounterR.InstanceName = my_letter
+                        PRV_PCounter(CountDisk).pDisk = my_letter
+                        PRV_PCounter(CountDisk).pCounterR = New System.Diagnostics.PerformanceCounter
+                        PRV_PCounter(CountDisk).pCounterR.CategoryName = "LogicalDisk"
+                        PRV_PCounter(CountDisk).pCounterR.CounterName = "Disk Read Bytes/sec"
+                        PRV_PCounter(CountDisk).pCounterR.ReadOnly = True
+                        PRV_PCounter(CountDisk).pCounterR.InstanceName = my_letter
 
-                        PRV_PCounter(j).pCounterW = New System.Diagnostics.PerformanceCounter
-                        PRV_PCounter(j).pCounterW.CategoryName = "LogicalDisk"
-                        PRV_PCounter(j).pCounterW.CounterName = "Disk Write Bytes/sec"
-                        PRV_PCounter(j).pCounterW.ReadOnly = True
-                        PRV_PCounter(j).pCounterW.InstanceName = my_letter
+                        PRV_PCounter(CountDisk).pCounterW = New System.Diagnostics.PerformanceCounter
+                        PRV_PCounter(CountDisk).pCounterW.CategoryName = "LogicalDisk"
+                        PRV_PCounter(CountDisk).pCounterW.CounterName = "Disk Write Bytes/sec"
+                        PRV_PCounter(CountDisk).pCounterW.ReadOnly = True
+                        PRV_PCounter(CountDisk).pCounterW.InstanceName = my_letter
 
                         CountDisk += 1
 
@@ -728,7 +724,7 @@ Public Class Form_Main
             HDD_LastRescan = HDD_LastRescan + 1
             If HDD_LastRescan > 1 Then
                 'RESCAN EVERY 10 SECONDS
-                HDD_LastRescan = 1 + 1
+                HDD_LastRescan = 2
             End If
         End If
 
