@@ -1,5 +1,5 @@
 ''' <summary>
-''' J1-J7 and J14: start, LED, drives list, rescan, colours, refresh rate and exit.
+''' Start, LED, drives list, rescan, colours, refresh rate and exit.
 ''' </summary>
 Public Class FormMainTests
 

@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' J8-J13: autostart, the update server's checks, donate and register, about.
+''' Autostart, the update server's checks, donate and register, about.
 ''' </summary>
 Public Class ServicesTests
 
